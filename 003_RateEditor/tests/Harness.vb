@@ -1,0 +1,59 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the Rate Editor's own default form as the program does. My.Forms is per thread, so each
+''' test runs on a thread of its own and gets a new default form; the ini beside the host exe picks
+''' the backend and the working directory is a new folder, so the SQLite file starts empty.
+''' </summary>
+Friend Module Harness
+    Friend ReadOnly IniFolder As String = Global.RateEditor.My.MyProject.Application.Info.DirectoryPath
+
+    Friend Sub OnUiThread(body As Action)
+        Dim Failure As Exception = Nothing
+        Dim UiThread As New Thread(Sub()
+                                       Try
+                                           body()
+                                       Catch ex As Exception
+                                           Failure = ex
+                                       End Try
+                                   End Sub)
+        UiThread.SetApartmentState(ApartmentState.STA)
+        UiThread.Start()
+        UiThread.Join()
+        If Failure IsNot Nothing Then Throw New Exception(Failure.Message, Failure)
+    End Sub
+
+    ''' <summary>Writes the ini that selects the backend ("" for none) and starts the form.</summary>
+    Friend Function StartForm(backend As String) As Global.RateEditor.RateEditor
+        Directory.SetCurrentDirectory(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "re-" & Guid.NewGuid.ToString("N"))).FullName)
+        File.Delete(Path.Combine(IniFolder, "TekRADIUS.ini"))
+        File.Delete(Path.Combine(IniFolder, "TekRADIUSLT.ini"))
+        If backend = "LT" Then File.WriteAllText(Path.Combine(IniFolder, "TekRADIUSLT.ini"), "")
+        Dim Form = Global.RateEditor.My.MyProject.Forms.RateEditor
+        Form.Show()
+        Pump()
+        Return Form
+    End Function
+
+    ''' <summary>Lets the posts queued through BeginInvoke land.</summary>
+    Friend Sub Pump(Optional milliseconds As Integer = 300)
+        Dim Until = DateTime.Now.AddMilliseconds(milliseconds)
+        Do
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop While DateTime.Now < Until
+    End Sub
+
+    ''' <summary>Raises a control's event as the user's click or key would, through its On... method.</summary>
+    Friend Sub Raise(target As Control, method As String, args As EventArgs)
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
+        Pump()
+    End Sub
+
+    Friend Function Texts(list As ListView) As String()
+        Return list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+    End Function
+End Module
