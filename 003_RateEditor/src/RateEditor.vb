@@ -676,6 +676,9 @@ Public Class RateEditor
                 Using Conn As New SQLiteConnection(Conn_StrLT)
                     Conn.Open()
                     Using Cmd As SQLiteCommand = Conn.CreateCommand
+                        ' A new SQLiteCommand's CommandText is Nothing, unlike SqlCommand's "", and the
+                        ' Finally below reads it for lines that set no command.
+                        Cmd.CommandText = ""
                         For Each element In CSV_Array
                             Try
                                 If RateEntryRegEx.IsMatch(element) And CommentRegEx.IsMatch(element) = False Then
@@ -787,7 +790,7 @@ Public Class RateEditor
                     Conn.Open()
                     Using Cmd As SQLiteCommand = Conn.CreateCommand
                         Cmd.CommandText = "Select Count(*) from Rates WHERE Prefix <> 'Table' and Resolution <> 0 and Price <> 0"
-                        FormHandle.BeginInvoke(New UpdateProgressBarMaxCB(AddressOf UpdateProgressBarMax), Cmd.ExecuteScalar())
+                        FormHandle.BeginInvoke(New UpdateProgressBarMaxCB(AddressOf UpdateProgressBarMax), CInt(Cmd.ExecuteScalar()))
                         Cmd.CommandText = "Select * from Rates WHERE Prefix <> 'Table' and Resolution <> 0 and Price <> 0"
                         Using DR As SQLiteDataReader = Cmd.ExecuteReader
                             While DR.Read
@@ -1175,7 +1178,7 @@ Public Class RateEditor
                                     ' For an existing table, the type changes on all of its rows,
                                     ' including the marker row.
                                     Command.CommandText = "UPDATE Rates SET [Type]=@Type WHERE [Name]=@Name"
-                                    Command.Parameters.AddWithValue("@Name", TableList.SelectedItems(0).Text)
+                                    Command.Parameters.AddWithValue("@Name", TableList.Items(EditTableName.Text).Text)
                                     m = "Rate table '" & EditTableName.Text & "' has been updated..."
                                 Else
                                     ' A new table is just its marker row. It stays listed under
@@ -1194,7 +1197,7 @@ Public Class RateEditor
                             Using Cmd As SQLiteCommand = Conn.CreateCommand
                                 If TableList.Items.ContainsKey(EditTableName.Text) Then
                                     Cmd.CommandText = "UPDATE Rates SET [Type]=@Type WHERE [Name]=@Name"
-                                    Cmd.Parameters.AddWithValue("@Name", TableList.SelectedItems(0).Text)
+                                    Cmd.Parameters.AddWithValue("@Name", TableList.Items(EditTableName.Text).Text)
                                     m = "Rate table '" & EditTableName.Text & "' has been updated..."
                                 Else
                                     Cmd.CommandText = "INSERT into Rates values(@Name, 'Table', '', 0, 0, @Type)"

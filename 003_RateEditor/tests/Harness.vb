@@ -52,6 +52,59 @@ Friend Module Harness
         target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {args.GetType()}, Nothing).Invoke(target, {args})
         Pump()
     End Sub
+    ''' <summary>Answers the next confirmation box with its Yes button, as the user would.</summary>
+    Friend Sub AnswerYes()
+        Dim Clock As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Clock.Tick, Sub()
+                                   For Each Dialog As Form In Application.OpenForms
+                                       Dim Yes = Dialog.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                       If Yes IsNot Nothing Then
+                                           Clock.Dispose()
+                                           Yes.PerformClick()
+                                           Exit Sub
+                                       End If
+                                   Next
+                               End Sub
+        Clock.Start()
+    End Sub
+
+    ''' <summary>Runs one of the form's worker routines on its own thread, as its click handler does.</summary>
+    Friend Sub RunWorker(form As Form, routine As String, path As String)
+        Dim Method = form.GetType().GetMethod(routine, BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim Worker As New Thread(Sub() Method.Invoke(form, {path})) With {.IsBackground = True}
+        Worker.Start()
+        While Worker.IsAlive
+            Pump(50)
+        End While
+        Pump()
+    End Sub
+
+    Friend Sub AddTable(form As Global.RateEditor.RateEditor, name As String, Optional type As String = "VoIP")
+        form.EditTableName.Text = name
+        form.EditTableType.Text = type
+        form.Table_Add.PerformClick()
+        Pump()
+    End Sub
+
+    Friend Sub AddRate(form As Global.RateEditor.RateEditor, prefix As String, destination As String, resolution As String, price As String)
+        form.PFix.Text = prefix
+        form.Dest.Text = destination
+        form.Res.Text = resolution
+        form.Prc.Text = price
+        form.RateAdd.PerformClick()
+        Pump()
+    End Sub
+
+    ''' <summary>Lists every table and clicks the named one.</summary>
+    Friend Sub SelectTable(form As Global.RateEditor.RateEditor, name As String)
+        form.TableSearch.Text = ""
+        form.TableSearch_Button.PerformClick()
+        Pump()
+        Dim Item = form.TableList.Items(name)
+        Item.Selected = True
+        form.TableList.FocusedItem = Item
+        Raise(form.TableList, "OnClick", EventArgs.Empty)
+    End Sub
 
     Friend Function Texts(list As ListView) As String()
         Return list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()

@@ -11,4 +11,31 @@ Public Class StartTests
                        Form.Close()
                    End Sub)
     End Sub
+
+    <Fact>
+    Public Sub StartWithoutIniRefusesActions()
+        OnUiThread(Sub()
+                       Dim Form = StartForm("")
+                       Assert.Equal("Settings could not be loaded. Please reconfigure.", Form.Status_Label.Text)
+                       AddTable(Form, "Alpha")
+                       Assert.Equal("SQL Connection is not initialized...", Form.Status_Label.Text)
+                       Assert.Empty(Texts(Form.TableList))
+                       Form.Close()
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HelpAboutOpensAboutFormAndExitCloses()
+        OnUiThread(Sub()
+                       Dim Form = StartForm("LT")
+                       Form.AboutToolStripMenuItem.PerformClick()
+                       Pump()
+                       Assert.True(Global.RateEditor.My.MyProject.Forms.AboutBox.Visible)
+                       Assert.StartsWith("Version ", Global.RateEditor.My.MyProject.Forms.AboutBox.LabelVersion.Text)
+                       Global.RateEditor.My.MyProject.Forms.AboutBox.OKButton.PerformClick()
+                       Form.ExitToolStripMenuItem.PerformClick()
+                       Pump()
+                       Assert.True(Form.IsDisposed)
+                   End Sub)
+    End Sub
 End Class
