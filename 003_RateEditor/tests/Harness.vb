@@ -1,4 +1,9 @@
+Imports System.Diagnostics
+Imports System.Net
+Imports System.Net.Sockets
 Imports System.Reflection
+Imports System.Security.Cryptography
+Imports System.Text
 Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -18,6 +23,9 @@ Friend Module Harness
                                            body()
                                        Catch ex As Exception
                                            Failure = ex
+                                       Finally
+                                           If StandIn IsNot Nothing Then StandIn.Kill()
+                                           StandIn = Nothing
                                        End Try
                                    End Sub)
         UiThread.SetApartmentState(ApartmentState.STA)
@@ -26,16 +34,54 @@ Friend Module Harness
         If Failure IsNot Nothing Then Throw New Exception(Failure.Message, Failure)
     End Sub
 
-    ''' <summary>Writes the ini that selects the backend ("" for none) and starts the form.</summary>
-    Friend Function StartForm(backend As String) As Global.RateEditor.RateEditor
+    Private StandIn As Process
+
+    ''' <summary>
+    ''' Writes the ini that selects the backend ("LT", "SQL" or "" for none) and starts the form. For
+    ''' "SQL" the SQL Server stand-in of stubs/ serves a new database file for user "re", password
+    ''' "secret"; the ini carries the given password, encrypted as the program expects if asked.
+    ''' </summary>
+    Friend Function StartForm(backend As String, Optional password As String = "secret", Optional encrypt As Boolean = False) As Global.RateEditor.RateEditor
         Directory.SetCurrentDirectory(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "re-" & Guid.NewGuid.ToString("N"))).FullName)
         File.Delete(Path.Combine(IniFolder, "TekRADIUS.ini"))
         File.Delete(Path.Combine(IniFolder, "TekRADIUSLT.ini"))
         If backend = "LT" Then File.WriteAllText(Path.Combine(IniFolder, "TekRADIUSLT.ini"), "")
+        If backend = "SQL" Then
+            Dim Port = StartStandIn()
+            If encrypt Then password = EncryptPassword(password, "re")
+            File.WriteAllLines(Path.Combine(IniFolder, "TekRADIUS.ini"), {"[Database]", "SQL_Server=127.0.0.1," & Port, "Catalog=Rates", "Username=re", "Password=" & password, "EncryptPasswords=" & If(encrypt, 1, 0)})
+        End If
         Dim Form = Global.RateEditor.My.MyProject.Forms.RateEditor
         Form.Show()
         Pump()
         Return Form
+    End Function
+
+    Private Function StartStandIn() As Integer
+        Dim Probe As New TcpListener(IPAddress.Loopback, 0)
+        Probe.Start()
+        Dim Port = CType(Probe.LocalEndpoint, IPEndPoint).Port
+        Probe.Stop()
+        Dim Root = New DirectoryInfo(IniFolder)
+        While Not Directory.Exists(Path.Combine(Root.FullName, "stubs"))
+            Root = Root.Parent
+        End While
+        Dim Dll = Directory.GetFiles(Path.Combine(Root.FullName, "stubs", "SqlServerStandIn", "bin"), "SqlServerStandIn.dll", SearchOption.AllDirectories).First()
+        StandIn = Process.Start(New ProcessStartInfo("dotnet", String.Format("""{0}"" {1} re secret standin.db", Dll, Port)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        StandIn.StandardOutput.ReadLine()
+        Return Port
+    End Function
+
+    ''' <summary>The ini's password encryption: Triple DES keyed by the hash of the lowercased user name.</summary>
+    Private Function EncryptPassword(plain As String, user As String) As String
+        Dim Key = BitConverter.ToString(MD5.Create().ComputeHash(Encoding.UTF8.GetBytes(user)), 0, 8).Replace("-", "").ToLower
+        Dim Sha = SHA1.Create()
+        Dim TripleDes As New TripleDESCryptoServiceProvider With {
+            .Key = Sha.ComputeHash(Encoding.Unicode.GetBytes(Key)).Concat(New Byte(3) {}).ToArray(),
+            .IV = Sha.ComputeHash(New Byte() {}).Take(8).ToArray()
+        }
+        Dim Bytes = Encoding.Unicode.GetBytes(plain)
+        Return Convert.ToBase64String(TripleDes.CreateEncryptor().TransformFinalBlock(Bytes, 0, Bytes.Length))
     End Function
 
     ''' <summary>Lets the posts queued through BeginInvoke land.</summary>

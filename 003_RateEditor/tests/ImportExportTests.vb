@@ -2,6 +2,8 @@ Public Class ImportExportTests
     <Theory>
     <InlineData("LT", True, "UK Mobile")>
     <InlineData("LT", False, "UK")>
+    <InlineData("SQL", True, "UK Mobile")>
+    <InlineData("SQL", False, "UK")>
     Public Sub ImportInsertsNewRowsAndUpdatesKnownOnesWhenTicked(backend As String, update As Boolean, destination As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)
@@ -20,6 +22,7 @@ Public Class ImportExportTests
 
     <Theory>
     <InlineData("LT")>
+    <InlineData("SQL")>
     Public Sub ExportWritesRatesWithAPrice(backend As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)

@@ -1,6 +1,7 @@
 Public Class RateTests
     <Theory>
     <InlineData("LT")>
+    <InlineData("SQL")>
     Public Sub AddUpdateAndRefuseRates(backend As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)
@@ -23,6 +24,7 @@ Public Class RateTests
 
     <Theory>
     <InlineData("LT")>
+    <InlineData("SQL")>
     Public Sub ClickSortAndDeleteRates(backend As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)

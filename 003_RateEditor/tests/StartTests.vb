@@ -1,6 +1,7 @@
 Public Class StartTests
     <Theory>
     <InlineData("LT")>
+    <InlineData("SQL")>
     Public Sub StartCreatesRatesWithDefaultTableSelected(backend As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)
@@ -36,6 +37,30 @@ Public Class StartTests
                        Form.ExitToolStripMenuItem.PerformClick()
                        Pump()
                        Assert.True(Form.IsDisposed)
+                   End Sub)
+    End Sub
+End Class
+
+Public Class SqlServerLoginTests
+    <Fact>
+    Public Sub StartDecryptsEncryptedPassword()
+        OnUiThread(Sub()
+                       Dim Form = StartForm("SQL", "secret", True)
+                       Assert.Equal({"Default"}, Texts(Form.TableList))
+                       Form.Close()
+                   End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub WrongPasswordIsRefusedAndActionsReportIt(encrypt As Boolean)
+        OnUiThread(Sub()
+                       Dim Form = StartForm("SQL", "wrong", encrypt)
+                       Assert.Empty(Texts(Form.TableList))
+                       AddTable(Form, "Alpha")
+                       Assert.Equal("SQL Connection is not initialized...", Form.Status_Label.Text)
+                       Form.Close()
                    End Sub)
     End Sub
 End Class

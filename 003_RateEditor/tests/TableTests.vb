@@ -1,6 +1,7 @@
 Public Class TableTests
     <Theory>
     <InlineData("LT")>
+    <InlineData("SQL")>
     Public Sub SearchListsTablesByPrefixOrAll(backend As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)
@@ -19,6 +20,7 @@ Public Class TableTests
 
     <Theory>
     <InlineData("LT")>
+    <InlineData("SQL")>
     Public Sub CreateSelectAndUpdateTable(backend As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)
@@ -45,6 +47,7 @@ Public Class TableTests
 
     <Theory>
     <InlineData("LT")>
+    <InlineData("SQL")>
     Public Sub DeleteTableAfterYes(backend As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)

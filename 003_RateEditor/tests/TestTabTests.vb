@@ -1,6 +1,7 @@
 Public Class TestTabTests
     <Theory>
     <InlineData("LT")>
+    <InlineData("SQL")>
     Public Sub AuthorizedSecondsAndChargedAmountUseLongestPrefix(backend As String)
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)
