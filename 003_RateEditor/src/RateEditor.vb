@@ -638,6 +638,9 @@ Public Class RateEditor
                     Using SQL_Command As SqlClient.SqlCommand = SQL_Connection.CreateCommand
                         For Each element In CSV_Array
                             Try
+                                ' Cleared for every line, so the Finally below counts only what this
+                                ' line ran, not the previous line's command.
+                                SQL_Command.CommandText = ""
                                 If RateEntryRegEx.IsMatch(element) And CommentRegEx.IsMatch(element) = False Then
                                     SQL_Command.Parameters.Clear()
                                     SQL_Command.Parameters.AddWithValue("@Name", element.Split(";").GetValue(0).ToString.Trim)
@@ -676,11 +679,9 @@ Public Class RateEditor
                 Using Conn As New SQLiteConnection(Conn_StrLT)
                     Conn.Open()
                     Using Cmd As SQLiteCommand = Conn.CreateCommand
-                        ' A new SQLiteCommand's CommandText is Nothing, unlike SqlCommand's "", and the
-                        ' Finally below reads it for lines that set no command.
-                        Cmd.CommandText = ""
                         For Each element In CSV_Array
                             Try
+                                Cmd.CommandText = ""
                                 If RateEntryRegEx.IsMatch(element) And CommentRegEx.IsMatch(element) = False Then
                                     Cmd.Parameters.Clear()
                                     Cmd.Parameters.AddWithValue("@Name", element.Split(";").GetValue(0).ToString.Trim)
