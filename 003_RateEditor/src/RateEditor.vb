@@ -377,6 +377,8 @@ Public Class RateEditor
             ' lands before the item adds queued below.
             FormHandle.BeginInvoke(New ResetRateListCB(AddressOf ResetRateList))
             Dim ListViewItem As ListViewItem
+            ' The rows are counted here, because the list itself changes only when the posts land.
+            Dim Count = 0
             If Not isLT Then
                 Using SQL_Connection As New SqlClient.SqlConnection(Conn_Str.ToString)
                     SQL_Connection.Open()
@@ -401,6 +403,7 @@ Public Class RateEditor
                                 ' 1 to 3.
                                 ListViewItem.SubItems.AddRange({SQL_DataReader(2).ToString, SQL_DataReader(3).ToString, SQL_DataReader(4).ToString})
                                 FormHandle.BeginInvoke(New Add2RateListCB(AddressOf Add2RateList), ListViewItem)
+                                Count += 1
                             End While
                         End Using
                     End Using
@@ -421,12 +424,13 @@ Public Class RateEditor
                                 }
                                 ListViewItem.SubItems.AddRange({DR(2).ToString, DR(3).ToString, DR(4).ToString})
                                 FormHandle.BeginInvoke(New Add2RateListCB(AddressOf Add2RateList), ListViewItem)
+                                Count += 1
                             End While
                         End Using
                     End Using
                 End Using
             End If
-            If Not RateList.Items.Count = 0 Then FormHandle.BeginInvoke(New UpdateStatusCB(AddressOf UpdateStatus), SelectedTable & " table has " & RateList.Items.Count & " record(s).")
+            If Not Count = 0 Then FormHandle.BeginInvoke(New UpdateStatusCB(AddressOf UpdateStatus), SelectedTable & " table has " & Count & " record(s).")
         Catch ex As Exception
             FormHandle.BeginInvoke(New UpdateStatusCB(AddressOf UpdateStatus), ex.Message.Replace(vbCrLf, " "))
         End Try
@@ -638,8 +642,8 @@ Public Class RateEditor
                     Using SQL_Command As SqlClient.SqlCommand = SQL_Connection.CreateCommand
                         For Each element In CSV_Array
                             Try
-                                ' Cleared for every line, so the Finally below counts only what this
-                                ' line ran, not the previous line's command.
+                                ' Cleared for every line and on a failure, so the Finally below counts
+                                ' only what this line ran successfully, not the previous line's command.
                                 SQL_Command.CommandText = ""
                                 If RateEntryRegEx.IsMatch(element) And CommentRegEx.IsMatch(element) = False Then
                                     SQL_Command.Parameters.Clear()
@@ -662,6 +666,7 @@ Public Class RateEditor
                                     If (SQL_Command.CommandText.Contains("UPDATE") AndAlso UpdateExistingRate.Checked) Or SQL_Command.CommandText.Contains("INSERT") Then SQL_Command.ExecuteNonQuery()
                                 End If
                             Catch ex As Exception
+                                SQL_Command.CommandText = ""
                                 FormHandle.BeginInvoke(New UpdateReportCB(AddressOf UpdateReport), ex.Message.Replace(vbCrLf, " "))
                             Finally
                                 Select Case True
@@ -701,6 +706,7 @@ Public Class RateEditor
                                     If (Cmd.CommandText.Contains("UPDATE") AndAlso UpdateExistingRate.Checked) Or Cmd.CommandText.Contains("INSERT") Then Cmd.ExecuteNonQuery()
                                 End If
                             Catch ex As Exception
+                                Cmd.CommandText = ""
                                 FormHandle.BeginInvoke(New UpdateReportCB(AddressOf UpdateReport), ex.Message.Replace(vbCrLf, " "))
                             Finally
                                 Select Case True
@@ -1211,12 +1217,15 @@ Public Class RateEditor
                         End Using
                     End If
                 Catch ex As Exception
-                    Status_Label.Text = ex.Message.Replace(vbCrLf, " ")
+                    m = ex.Message.Replace(vbCrLf, " ")
                 Finally
-                    ' The list is re-queried and the named table is focused and selected again.
+                    ' The list is re-queried and the named table, when listed, is focused and
+                    ' selected again.
                     Update_TableList(EditTableName.Text)
-                    TableList.FocusedItem = TableList.Items.Find(EditTableName.Text, False).GetValue(0)
-                    TableList.FocusedItem.Selected = True
+                    If TableList.Items.ContainsKey(EditTableName.Text) Then
+                        TableList.FocusedItem = TableList.Items.Find(EditTableName.Text, False).GetValue(0)
+                        TableList.FocusedItem.Selected = True
+                    End If
                     Status_Label.Text = m
                 End Try
             Else
@@ -1295,7 +1304,7 @@ Public Class RateEditor
     End Sub
 
     Private Sub CAPhoneNumber_KeyDown(sender As Object, e As KeyEventArgs) Handles CAPhoneNumber.KeyDown, Credit.KeyDown
-        If e.KeyCode = Keys.Delete Then CalculateCA()
+        If e.KeyCode = Keys.Enter Then CalculateCA()
     End Sub
 
     Private Sub CalculateCC()
@@ -1327,7 +1336,7 @@ Public Class RateEditor
     End Sub
 
     Private Sub CCPhoneNumber_KeyDown(sender As Object, e As KeyEventArgs) Handles CCPhoneNumber.KeyDown, UsedSeconds.KeyDown
-        If e.KeyCode = Keys.Delete Then CalculateCC()
+        If e.KeyCode = Keys.Enter Then CalculateCC()
     End Sub
 
     Private Sub RateList_ColumnClick(o As Object, e As ColumnClickEventArgs) Handles RateList.ColumnClick

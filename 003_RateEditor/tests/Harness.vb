@@ -152,6 +152,20 @@ Friend Module Harness
         Raise(form.TableList, "OnClick", EventArgs.Empty)
     End Sub
 
+    ''' <summary>
+    ''' Makes the backend's database refuse new rows named "Refused", as a database refuses a row
+    ''' that breaks its rules. The SQL Server stand-in keeps its rows in standin.db.
+    ''' </summary>
+    Friend Sub RefuseRowsNamedRefused(backend As String)
+        Using Conn As New System.Data.SQLite.SQLiteConnection("Data Source=" & If(backend = "LT", "TekRADIUSLT.db3", "standin.db"))
+            Conn.Open()
+            Using Cmd = Conn.CreateCommand
+                Cmd.CommandText = "CREATE TRIGGER Refuse BEFORE INSERT ON Rates WHEN NEW.Name = 'Refused' BEGIN SELECT RAISE(ABORT, 'Row refused'); END"
+                Cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
     Friend Function Texts(list As ListView) As String()
         Return list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
     End Function

@@ -8,8 +8,9 @@ Public Class ImportExportTests
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)
                        AddRate(Form, "44", "UK", "60", "1")
+                       RefuseRowsNamedRefused(backend)
                        Dim Csv = Path.GetFullPath("rates.csv")
-                       File.WriteAllLines(Csv, {"'Name;Prefix;Destination;Resolution;Price;Type", "Default;44;UK Mobile;30;2;VoIP", "Default;90;Turkey;60;0.5;VoIP", "'end of rates"})
+                       File.WriteAllLines(Csv, {"'Name;Prefix;Destination;Resolution;Price;Type", "Default;44;UK Mobile;30;2;VoIP", "Default;90;Turkey;60;0.5;VoIP", "Refused;1;Nowhere;60;1;VoIP", "'end of rates"})
                        Form.UpdateExistingRate.Checked = update
                        RunWorker(Form, "ImportSub", Csv)
                        Assert.Contains(If(update, 1, 0) & " record(s) updated." & vbCrLf & "1 record(s) inserted.", Form.Report.Text)

@@ -6,7 +6,7 @@ Public Class RateTests
         OnUiThread(Sub()
                        Dim Form = StartForm(backend)
                        AddRate(Form, "90", "Turkey", "60", "0,05")
-                       Assert.Equal("New rate entry 'Turkey' for the table 'Default' has been inserted...", Form.Status_Label.Text)
+                       Assert.Equal("Default table has 1 record(s).", Form.Status_Label.Text)
                        Assert.Equal({"90", "Turkey", "60", "0.05"}, Form.RateList.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
                        Form.Dest.Text = "Turkey Fixed"
                        Form.Res.Text = "30"

@@ -32,7 +32,7 @@ Public Class TableTests
                        SelectTable(Form, "Default")
                        Assert.Empty(Texts(Form.RateList))
                        SelectTable(Form, "Alpha")
-                       Assert.Equal("Table 'Alpha' selected...", Form.Status_Label.Text)
+                       Assert.Equal("Alpha table has 1 record(s).", Form.Status_Label.Text)
                        Assert.True(Form.TableList.Items("Alpha").Font.Bold)
                        Assert.Equal({"44"}, Texts(Form.RateList))
                        Assert.Equal("Alpha", Form.EditTableName.Text)
@@ -41,6 +41,11 @@ Public Class TableTests
                        Assert.Equal("Rate table 'Alpha' has been updated...", Form.Status_Label.Text)
                        Assert.Equal({"Alpha"}, Texts(Form.TableList))
                        Assert.True(Form.TableList.Items("Alpha").Selected)
+                       ' A table that the database refuses is reported, not listed.
+                       RefuseRowsNamedRefused(backend)
+                       AddTable(Form, "Refused")
+                       Assert.Contains("Row refused", Form.Status_Label.Text)
+                       Assert.Empty(Texts(Form.TableList))
                        Form.Close()
                    End Sub)
     End Sub
