@@ -42,7 +42,7 @@ namespace TRServices
             }
             catch (Exception ex)
             {
-                WritetoEventLog("VoIP authorization cannot be performed. " + ex.Message.Replace(ControlChars.CrLf, " "), System.Diagnostics.EventLogEntryType.Error);
+                WritetoEventLog("VoIP authorization cannot be performed. " + ex.Message.Replace(ControlChars.CrLf, " "), EventLogEntryType.Error);
                 functionReturnValue = -1;
             }
             return functionReturnValue;
@@ -86,7 +86,7 @@ namespace TRServices
             }
             catch (Exception ex)
             {
-                WritetoEventLog("VoIP charged amount cannot be calculated. " + ex.Message.Replace(ControlChars.CrLf, " "), System.Diagnostics.EventLogEntryType.Error);
+                WritetoEventLog("VoIP charged amount cannot be calculated. " + ex.Message.Replace(ControlChars.CrLf, " "), EventLogEntryType.Error);
                 functionReturnValue = -1;
             }
             return functionReturnValue;
@@ -94,7 +94,6 @@ namespace TRServices
 
         public decimal CreditAmount(string Username, string CallingStationId, string CalledStationId, string Authentication, int Direction, SqlConnection myConn)
         {
-            decimal functionReturnValue = default(decimal);
             decimal Credits = 0;
             try
             {
@@ -103,7 +102,7 @@ namespace TRServices
                     Command.CommandText = "SELECT Val from " + Authentication + " with (nolock) WHERE UserName = @UserName and Attribute = 'soltelin|3' and AttrType=0";
                     Command.Parameters.AddWithValue("@UserName", Username ?? string.Empty);
                     object retVal = Command.ExecuteScalar();
-                    if (!object.ReferenceEquals(retVal, System.DBNull.Value) && !object.Equals(retVal, null))
+                    if (retVal != DBNull.Value && retVal != null)
                     {
                         Credits = decimal.Parse(retVal.ToString().Trim(), NumberStyles.Float, CultureInfo.InvariantCulture);
                     }
@@ -111,20 +110,19 @@ namespace TRServices
             }
             catch (Exception ex)
             {
-                WritetoEventLog("VoIP credit amount cannot be calculated. " + ex.Message.Replace(ControlChars.CrLf, " "), System.Diagnostics.EventLogEntryType.Error);
+                WritetoEventLog("VoIP credit amount cannot be calculated. " + ex.Message.Replace(ControlChars.CrLf, " "), EventLogEntryType.Error);
             }
-            functionReturnValue = Credits;
-            return functionReturnValue;
+            return Credits;
         }
 
-        private static void WritetoEventLog(string sEvent, System.Diagnostics.EventLogEntryType MessType)
+        private static void WritetoEventLog(string sEvent, EventLogEntryType MessType)
         {
             string sSource = "TekRADIUS";
             try
             {
-                if (!System.Diagnostics.EventLog.SourceExists(sSource, "."))
-                    System.Diagnostics.EventLog.CreateEventSource(sSource, "Application");
-                using (System.Diagnostics.EventLog appLog = new System.Diagnostics.EventLog("Application", ".", sSource))
+                if (!EventLog.SourceExists(sSource, "."))
+                    EventLog.CreateEventSource(sSource, "Application");
+                using (EventLog appLog = new EventLog("Application", ".", sSource))
                 {
                     appLog.WriteEntry(sEvent, MessType, 0);
                 }

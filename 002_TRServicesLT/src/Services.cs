@@ -23,10 +23,10 @@ namespace TRServicesLT
                         if (reader.HasRows)
                         {
                             reader.Read();
-                            if (decimal.Compare(Convert.ToDecimal(reader[1]), 0m) == 0)
+                            if (Convert.ToDecimal(reader[1]) == 0)
                                 auth_amount = 3600;
                             else
-                                auth_amount = Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(Microsoft.VisualBasic.Conversion.Fix(Microsoft.VisualBasic.CompilerServices.Operators.MultiplyObject(System.Convert.ToDecimal(Credit) / Convert.ToDecimal(reader[1]), reader[0])));
+                                auth_amount = Convert.ToInt32(Conversion.Fix(Credit / Convert.ToDecimal(reader[1]) * Convert.ToDecimal(reader[0])));
                         }
                         else
                             auth_amount = -1;
@@ -56,13 +56,13 @@ namespace TRServicesLT
                             reader.Read();
                             uint res = Convert.ToUInt32(reader[0]);
                             decimal pr = Convert.ToDecimal(reader[1]);
-                            if ((long)Duration < (long)res)
+                            if (Duration < res)
                                 charged_amount = pr;
                             else
                             {
-                                uint r = checked((uint)(Duration % (long)res));
-                                charged_amount = decimal.Multiply(new decimal(((double)Duration - (double)r) / (double)res), pr);
-                                if ((long)r > 0L)
+                                uint r = checked((uint)(Duration % res));
+                                charged_amount = decimal.Multiply((Duration - r) / res, pr);
+                                if (r > 0)
                                     charged_amount = decimal.Add(charged_amount, pr); 
                             }
                         }
@@ -80,7 +80,6 @@ namespace TRServicesLT
      
         public decimal CreditAmount(string Username, string CallingStationId, string CalledStationId, string Authentication, int Direction, SQLiteConnection myConn)
         {
-            decimal Val_Credit = default;
             decimal Credit = default;
 
             try
@@ -91,15 +90,14 @@ namespace TRServicesLT
                     myCommand.Parameters.AddWithValue("@Username", Username);
                     object objExec = myCommand.ExecuteScalar();
                     if (objExec != DBNull.Value && objExec != null)
-                        Credit = decimal.Parse(objExec.ToString().Trim(), System.Globalization.NumberStyles.Float, CultureInfo.InvariantCulture);
+                        Credit = decimal.Parse(objExec.ToString().Trim(), NumberStyles.Float, CultureInfo.InvariantCulture);
                 }
             }
             catch (Exception)
             {
             }
 
-            Val_Credit = Credit;
-            return Val_Credit;
+            return Credit;
         }
 
         private static string QuoteIdentifier(string name)
