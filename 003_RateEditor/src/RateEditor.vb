@@ -478,7 +478,7 @@ Public Class RateEditor
                 INI_Array = File.ReadAllLines(INI_File)
                 ' The default "1" with Numeric set means a missing or non-numeric entry reads as
                 ' True.
-                Dim EncryptPasswords As Boolean = CBool(sGetINI(INI_Array, "Database", "EncryptPasswords", CStr(1), True))
+                Dim EncryptPasswords As Boolean = CBool(sGetINI(INI_Array, "Database", "EncryptPasswords", "1", True))
                 Dim SQLServer = sGetINI(INI_Array, "Database", "SQL_Server", "?", False)
                 Dim SQLCatalog = sGetINI(INI_Array, "Database", "Catalog", "?", False)
                 Dim SQLUsername = sGetINI(INI_Array, "Database", "Username", "?", False)
@@ -588,7 +588,7 @@ Public Class RateEditor
     ''' set, and the first matching key after it is taken.
     ''' </summary>
     Private Function sGetINI(arr() As String, Section As String, Key As String, sDefault As String, Numeric As Boolean) As String
-        Dim Regex = New Regex("=")
+        Dim KeyValueSeparator = New Regex("=")
         Dim sValue As String = sDefault
         Dim Sect_ok As Boolean = False
         Section = Section.ToLowerInvariant
@@ -596,8 +596,8 @@ Public Class RateEditor
         For Each element As String In arr
             If Not Sect_ok AndAlso Regex.IsMatch(element, "^\s*\[.*\]\s*$") Then
                 If Section = element.Replace("[", "").Replace("]", "").Replace(" ", "").ToLowerInvariant Then Sect_ok = True
-            ElseIf Sect_ok = True AndAlso element.Contains("=") AndAlso Key = Regex.Split(element, 2).GetValue(0).ToString().Trim.ToLowerInvariant Then
-                sValue = Regex.Split(element, 2).GetValue(1).ToString().Trim
+            ElseIf Sect_ok = True AndAlso element.Contains("=") AndAlso Key = KeyValueSeparator.Split(element, 2)(0).Trim.ToLowerInvariant Then
+                sValue = KeyValueSeparator.Split(element, 2)(1).Trim
                 If Not sValue = "" Then
                     ' Values are capped at 4096 characters. An empty value, or a non-numeric value
                     ' when Numeric is set, falls back to sDefault.
@@ -647,8 +647,8 @@ Public Class RateEditor
                                 SQL_Command.CommandText = ""
                                 If RateEntryRegEx.IsMatch(element) And CommentRegEx.IsMatch(element) = False Then
                                     SQL_Command.Parameters.Clear()
-                                    SQL_Command.Parameters.AddWithValue("@Name", element.Split(";").GetValue(0).ToString.Trim)
-                                    SQL_Command.Parameters.AddWithValue("@Prefix", element.Split(";").GetValue(1).ToString.Trim)
+                                    SQL_Command.Parameters.AddWithValue("@Name", element.Split(";")(0).Trim)
+                                    SQL_Command.Parameters.AddWithValue("@Prefix", element.Split(";")(1).Trim)
                                     ' A row is identified by Name and Prefix only. The UPDATE
                                     ' overwrites Type as well.
                                     SQL_Command.CommandText = "SELECT Count(*) from Rates Where Name=@Name and Prefix=@Prefix"
@@ -657,10 +657,10 @@ Public Class RateEditor
                                     Else
                                         SQL_Command.CommandText = "INSERT into Rates values(@Name, @Prefix, @Destination, @Resolution, @Price, @Type)"
                                     End If
-                                    SQL_Command.Parameters.AddWithValue("@Destination", element.Split(";").GetValue(2).ToString.Trim)
-                                    SQL_Command.Parameters.AddWithValue("@Resolution", element.Split(";").GetValue(3).ToString.Trim)
-                                    SQL_Command.Parameters.AddWithValue("@Price", element.Split(";").GetValue(4).ToString.Trim)
-                                    SQL_Command.Parameters.AddWithValue("@Type", element.Split(";").GetValue(5).ToString.Trim)
+                                    SQL_Command.Parameters.AddWithValue("@Destination", element.Split(";")(2).Trim)
+                                    SQL_Command.Parameters.AddWithValue("@Resolution", element.Split(";")(3).Trim)
+                                    SQL_Command.Parameters.AddWithValue("@Price", element.Split(";")(4).Trim)
+                                    SQL_Command.Parameters.AddWithValue("@Type", element.Split(";")(5).Trim)
                                     ' An existing row is rewritten only when "Update existing
                                     ' rates" is ticked. New rows are always inserted.
                                     If (SQL_Command.CommandText.Contains("UPDATE") AndAlso UpdateExistingRate.Checked) Or SQL_Command.CommandText.Contains("INSERT") Then SQL_Command.ExecuteNonQuery()
@@ -689,8 +689,8 @@ Public Class RateEditor
                                 Cmd.CommandText = ""
                                 If RateEntryRegEx.IsMatch(element) And CommentRegEx.IsMatch(element) = False Then
                                     Cmd.Parameters.Clear()
-                                    Cmd.Parameters.AddWithValue("@Name", element.Split(";").GetValue(0).ToString.Trim)
-                                    Cmd.Parameters.AddWithValue("@Prefix", element.Split(";").GetValue(1).ToString.Trim)
+                                    Cmd.Parameters.AddWithValue("@Name", element.Split(";")(0).Trim)
+                                    Cmd.Parameters.AddWithValue("@Prefix", element.Split(";")(1).Trim)
                                     ' Same Name and Prefix identity and update rule as the SQL
                                     ' Server branch.
                                     Cmd.CommandText = "SELECT Count(*) from Rates Where Name=@Name and Prefix=@Prefix"
@@ -699,10 +699,10 @@ Public Class RateEditor
                                     Else
                                         Cmd.CommandText = "INSERT into Rates values(@Name, @Prefix, @Destination, @Resolution, @Price, @Type)"
                                     End If
-                                    Cmd.Parameters.AddWithValue("@Destination", element.Split(";").GetValue(2).ToString.Trim)
-                                    Cmd.Parameters.AddWithValue("@Resolution", element.Split(";").GetValue(3).ToString.Trim)
-                                    Cmd.Parameters.AddWithValue("@Price", element.Split(";").GetValue(4).ToString.Trim)
-                                    Cmd.Parameters.AddWithValue("@Type", element.Split(";").GetValue(5).ToString.Trim)
+                                    Cmd.Parameters.AddWithValue("@Destination", element.Split(";")(2).Trim)
+                                    Cmd.Parameters.AddWithValue("@Resolution", element.Split(";")(3).Trim)
+                                    Cmd.Parameters.AddWithValue("@Price", element.Split(";")(4).Trim)
+                                    Cmd.Parameters.AddWithValue("@Type", element.Split(";")(5).Trim)
                                     If (Cmd.CommandText.Contains("UPDATE") AndAlso UpdateExistingRate.Checked) Or Cmd.CommandText.Contains("INSERT") Then Cmd.ExecuteNonQuery()
                                 End If
                             Catch ex As Exception
@@ -741,14 +741,14 @@ Public Class RateEditor
             CSVFile.Text = OpenFileDialog.FileName
             Report.Text = "Starting import process..."
             If isConn_Str_Initialized Then
-                Dim table = CSVFile.Text.Trim
+                Dim FilePath = CSVFile.Text.Trim
                 If Not CSVFile.Text = "" AndAlso File.Exists(CSVFile.Text) Then
                     ' IsBackground keeps this thread from holding the process open after the form
                     ' closes. The file path is passed as the thread argument.
-                    Dim CSV = New Thread(AddressOf Me.ImportSub) With {
+                    Dim ImportThread = New Thread(AddressOf Me.ImportSub) With {
                         .IsBackground = True
                     }
-                    CSV.Start(table)
+                    ImportThread.Start(FilePath)
                 Else
                     FormHandle.BeginInvoke(New UpdateStatusCB(AddressOf UpdateStatus), "File not found...")
                 End If
@@ -827,13 +827,13 @@ Public Class RateEditor
             If isConn_Str_Initialized Then
                 CSVFile.Text = CSVFile.Text.Trim
                 If Not CSVFile.Text = "" Then
-                    Dim table = CSVFile.Text
+                    Dim FilePath = CSVFile.Text
                     ' Background thread for the same reason as the import. The trimmed save path
                     ' is passed as the argument.
-                    Dim CSV As New Thread(AddressOf Me.ExportSub) With {
+                    Dim ExportThread As New Thread(AddressOf Me.ExportSub) With {
                         .IsBackground = True
                     }
-                    CSV.Start(table)
+                    ExportThread.Start(FilePath)
                 Else
                     Status_Label.Text = "File not found..."
                 End If
@@ -1086,10 +1086,9 @@ Public Class RateEditor
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this handles Click. It fills the four edit boxes from the first selected
-    ''' row.
+    ''' Fills the four edit boxes from the first selected row.
     ''' </summary>
-    Private Sub RateList_SelectedIndexChanged(sender As Object, e As EventArgs) Handles RateList.Click
+    Private Sub RateList_Click(sender As Object, e As EventArgs) Handles RateList.Click
         If Not RateList.SelectedItems.Count = 0 Then
             PFix.Text = RateList.SelectedItems(0).Text
             Dest.Text = RateList.SelectedItems(0).SubItems(1).Text
@@ -1223,7 +1222,7 @@ Public Class RateEditor
                     ' selected again.
                     Update_TableList(EditTableName.Text)
                     If TableList.Items.ContainsKey(EditTableName.Text) Then
-                        TableList.FocusedItem = TableList.Items.Find(EditTableName.Text, False).GetValue(0)
+                        TableList.FocusedItem = TableList.Items.Find(EditTableName.Text, False)(0)
                         TableList.FocusedItem.Selected = True
                     End If
                     Status_Label.Text = m
