@@ -197,10 +197,10 @@ Public Class RateEditor
         End Try
     End Sub
 
-    Private Shared Sub ToogleImport(Enabled As Boolean)
+    Private Shared Sub ToggleImport(Enabled As Boolean)
         Try
             If My.Forms.RateEditor.Import.InvokeRequired = True Then
-                My.Forms.RateEditor.Import.BeginInvoke(New ToogleImportCB(AddressOf ToogleImport), Enabled)
+                My.Forms.RateEditor.Import.BeginInvoke(New ToggleImportCB(AddressOf ToggleImport), Enabled)
             Else
                 SyncLock My.Forms.RateEditor.Import
                     My.Forms.RateEditor.Import.Enabled = Enabled
@@ -210,10 +210,10 @@ Public Class RateEditor
         End Try
     End Sub
 
-    Private Shared Sub ToogleExport(Enabled As Boolean)
+    Private Shared Sub ToggleExport(Enabled As Boolean)
         Try
             If My.Forms.RateEditor.Export.InvokeRequired = True Then
-                My.Forms.RateEditor.Export.BeginInvoke(New ToogleExportCB(AddressOf ToogleExport), Enabled)
+                My.Forms.RateEditor.Export.BeginInvoke(New ToggleExportCB(AddressOf ToggleExport), Enabled)
             Else
                 SyncLock My.Forms.RateEditor.Export
                     My.Forms.RateEditor.Export.Enabled = Enabled
@@ -628,8 +628,8 @@ Public Class RateEditor
         Dim RateEntryRegEx = New Regex(".+;\d+;.+;\d+;[\d|\.]+;.+", RegexOptions.Compiled)
         ' Lines starting with a single quote are comments and are never written.
         Dim CommentRegEx = New Regex("^'.*", RegexOptions.Compiled)
-        FormHandle.BeginInvoke(New ToogleImportCB(AddressOf ToogleImport), False)
-        FormHandle.BeginInvoke(New ToogleExportCB(AddressOf ToogleExport), False)
+        FormHandle.BeginInvoke(New ToggleImportCB(AddressOf ToggleImport), False)
+        FormHandle.BeginInvoke(New ToggleExportCB(AddressOf ToggleExport), False)
         Try
             Dim CSV_Array() As String = File.ReadAllLines(CSV)
             FormHandle.BeginInvoke(New UpdateReportCB(AddressOf UpdateReport), "CSV file has been read.")
@@ -732,8 +732,8 @@ Public Class RateEditor
         ' Whether the import succeeds or fails, the progress bar is reset and both buttons are
         ' re-enabled.
         FormHandle.BeginInvoke(New UpdateProgressBarMaxCB(AddressOf UpdateProgressBarMax), 0)
-        FormHandle.BeginInvoke(New ToogleImportCB(AddressOf ToogleImport), True)
-        FormHandle.BeginInvoke(New ToogleExportCB(AddressOf ToogleExport), True)
+        FormHandle.BeginInvoke(New ToggleImportCB(AddressOf ToggleImport), True)
+        FormHandle.BeginInvoke(New ToggleExportCB(AddressOf ToggleExport), True)
     End Sub
 
     Private Sub Import_Click(sender As Object, e As EventArgs) Handles Import.Click
@@ -764,8 +764,8 @@ Public Class RateEditor
         Dim Counter = 0
         Dim Output As String = ""
         FormHandle.BeginInvoke(New UpdateReportCB(AddressOf UpdateReport), "Starting export process...")
-        FormHandle.BeginInvoke(New ToogleImportCB(AddressOf ToogleImport), False)
-        FormHandle.BeginInvoke(New ToogleExportCB(AddressOf ToogleExport), False)
+        FormHandle.BeginInvoke(New ToggleImportCB(AddressOf ToggleImport), False)
+        FormHandle.BeginInvoke(New ToggleExportCB(AddressOf ToggleExport), False)
         Try
             ' Any existing file is removed first. If no rows qualify, nothing is written, so the
             ' file is then absent.
@@ -817,8 +817,8 @@ Public Class RateEditor
             FormHandle.BeginInvoke(New UpdateStatusCB(AddressOf UpdateStatus), ex.Message.Replace(vbCrLf, " ") & " (Export)")
         End Try
         FormHandle.BeginInvoke(New UpdateProgressBarMaxCB(AddressOf UpdateProgressBarMax), 0)
-        FormHandle.BeginInvoke(New ToogleImportCB(AddressOf ToogleImport), True)
-        FormHandle.BeginInvoke(New ToogleExportCB(AddressOf ToogleExport), True)
+        FormHandle.BeginInvoke(New ToggleImportCB(AddressOf ToggleImport), True)
+        FormHandle.BeginInvoke(New ToggleExportCB(AddressOf ToggleExport), True)
     End Sub
 
     Private Sub Export_Click(sender As Object, e As EventArgs) Handles Export.Click
@@ -1354,6 +1354,6 @@ Public Class RateEditor
     Public Delegate Sub ProgressBarPerformProgressCB()
     Public Delegate Sub ResetRateListCB()
     Public Delegate Sub Add2RateListCB(CBListViewItem As ListViewItem)
-    Public Delegate Sub ToogleImportCB(Enable As Boolean)
-    Public Delegate Sub ToogleExportCB(Enable As Boolean)
+    Public Delegate Sub ToggleImportCB(Enable As Boolean)
+    Public Delegate Sub ToggleExportCB(Enable As Boolean)
 End Class
